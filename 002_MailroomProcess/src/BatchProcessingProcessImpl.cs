@@ -17,7 +17,7 @@ namespace MailroomProcess
     class BatchProcessingProcessImpl : IBatchProcessingProcess, IDisposable
     {
         
-        const string SECKEY = "<ENCRYPTION_KEY>";
+        const string SECKEY = "<encryption-key>";
         Thread m_STAThread;
         clsMailroom m_MailroomServer;
         bool m_bExit;
