@@ -27,7 +27,7 @@ Public Module modMain
     ''' The product's program folder: the folder of the running program.
     ''' </summary>
     Public Function ExePath() As String
-        Return Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location)
+        Return Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory)
     End Function
 
 End Module

@@ -103,7 +103,7 @@ Public Class ServiceUtil
         ' dir>\InstallUtil.exe". The directory, and so the 32- or 64-bit tool, follows the bitness
         ' of this process.
         Dim sAssemblyLocation = GetType([Object]).Assembly.Location
-        Dim oPath As New Text.StringBuilder(sAssemblyLocation.Substring(0, sAssemblyLocation.LastIndexOf("\")))
+        Dim oPath As New Text.StringBuilder(sAssemblyLocation.Substring(0, sAssemblyLocation.LastIndexOf(IO.Path.DirectorySeparatorChar)))
         oPath.Append("\InstallUtil.exe")
         Return oPath.ToString()
     End Function

@@ -1302,7 +1302,7 @@ End Try
                 ' run is such a value.
                 ServiceStartupTypeServer = Integer.Parse(sKBModuleStartupType)
 
-                If ServiceStartupTypeServer <> GetStartupTypeKBModule() Then
+                If ServiceStartupTypeServer <> cboStartupTypeKBModule.SelectedIndex Then
                     bReinstallationKBServerRequired = True
                 End If
             Catch ex As Exception

@@ -162,7 +162,7 @@ Module modMain
         sAssemblyName = System.Reflection.Assembly.GetExecutingAssembly.Location
         ' Directory of the running assembly without a trailing backslash, e.g.
         ' "C:\App\InstallServices.exe" gives "C:\App".
-        tmpPath = sAssemblyName.Substring(0, sAssemblyName.LastIndexOf("\"c))
+        tmpPath = sAssemblyName.Substring(0, sAssemblyName.LastIndexOf(Path.DirectorySeparatorChar))
         Dim oOEMInfo As New Galtarix.OEM.OEMInfo
         Try
 
