@@ -17,7 +17,7 @@ export MONO_IOMAP=all MONO_EVENTLOG_TYPE=local:$(mktemp -d)
 log=$(mktemp)
 status=0
 for assembly in $(find . -path '*Tests/bin/Debug/net48/*Tests.dll' | sort); do
-    xvfb-run -a mono "$runner" "$assembly" -noshadow 2>&1 | tee -a "$log" || status=1
+    xvfb-run -a mono "$runner" "$assembly" -noshadow -parallel none 2>&1 | tee -a "$log" || status=1
 done
 passed=0; failed=0
 while read -r total errors fails skipped; do
