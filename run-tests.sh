@@ -13,7 +13,8 @@ fi
 dotnet build Galtarix.sln -nologo -v q -clp:ErrorsOnly || exit 1
 
 runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-export MONO_IOMAP=all MONO_EVENTLOG_TYPE=local:$(mktemp -d)
+# The tests write the settings of a fresh installation into a registry of their own.
+export MONO_IOMAP=all MONO_EVENTLOG_TYPE=local:$(mktemp -d) MONO_REGISTRY_PATH=$(mktemp -d)
 log=$(mktemp)
 status=0
 for assembly in $(find . -path '*Tests/bin/Debug/net48/*Tests.dll' | sort); do
