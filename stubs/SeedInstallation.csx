@@ -7,8 +7,8 @@ using Microsoft.Win32;
 string root = "/opt/galtarix";
 string server = Path.Combine(root, "Server");
 string capture = Path.Combine(root, "Capture");
-Directory.CreateDirectory(Path.Combine(capture, "Queue"));
-Directory.CreateDirectory(server);
+var queue = Directory.CreateDirectory(Path.Combine(capture, "Queue"));
+var serverFolder = Directory.CreateDirectory(server);
 // The service programs that the installers would put there; InstallServices registers them.
 File.WriteAllText(Path.Combine(server, "ServerSchedulerService.exe"), "");
 File.WriteAllText(Path.Combine(capture, "KBModuleService.exe"), "");
