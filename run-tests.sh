@@ -17,9 +17,13 @@ runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.consol
 export MONO_IOMAP=all MONO_EVENTLOG_TYPE=local:$(mktemp -d) MONO_REGISTRY_PATH=$(mktemp -d)
 log=$(mktemp)
 status=0
-for assembly in $(find . -path '*Tests/bin/Debug/net48/*Tests.dll' | sort); do
-    xvfb-run -a mono "$runner" "$assembly" -noshadow -parallel none 2>&1 | tee -a "$log" || status=1
+# The verdict is each assembly's summary: Mono may abort at exit on a thread that WCF's named-pipe
+# listener leaves waiting, after the summary is printed.
+assemblies=$(find . -path '*Tests/bin/Debug/net48/*Tests.dll' | sort)
+for assembly in $assemblies; do
+    xvfb-run -a mono "$runner" "$assembly" -noshadow -noappdomain -parallel none 2>&1 | tee -a "$log"
 done
+[ "$(grep -c 'Total: [0-9]*, Errors' "$log")" = "$(echo $assemblies | wc -w)" ] || status=1
 passed=0; failed=0
 while read -r total errors fails skipped; do
     passed=$((passed + total - errors - fails - skipped)); failed=$((failed + errors + fails))
