@@ -109,7 +109,8 @@ Public Class SetupTests
         Dim aMessages As List(Of String) = RunMain(DialogResult.No,
             Sub(oForm)
                 Dim oDialog As dlgSetupLogin = DirectCast(oForm, dlgSetupLogin)
-                aShown = {oDialog.txtUsernameAC.Text, oDialog.txtPasswordAC.Text, oDialog.optLocalSystemAccount.Checked, oDialog.cboStartupTypeKBModule.Text, oDialog.btnCancel.Visible}
+                aShown = {oDialog.txtUsernameAC.Text, oDialog.txtPasswordAC.Text, oDialog.optLocalSystemAccount.Checked, oDialog.cboStartupTypeKBModule.Text, oDialog.btnCancel.Visible,
+                          oDialog.txtPasswordAC.PasswordChar, oDialog.txtConfirmPasswordAC.PasswordChar, oDialog.txtPassword.PasswordChar, oDialog.txtConfirmPassword.PasswordChar}
                 oDialog.txtUsernameAC.Text = "clerk"
                 oDialog.txtPasswordAC.Text = "new"
                 oDialog.txtConfirmPasswordAC.Text = "new"
@@ -120,7 +121,7 @@ Public Class SetupTests
                 oDialog.cboStartupTypeKBModule.SelectedIndex = 0
                 oDialog.btnInstall.PerformClick()
             End Sub)
-        Assert.Equal(New Object() {"scan", "pw", True, "Manual", True}, aShown)
+        Assert.Equal(New Object() {"scan", "pw", True, "Manual", True, "*"c, "*"c, "*"c, "*"c}, aShown)
         ' The account check needs the Windows logon API; No goes on with Local System.
         Assert.EndsWith(Text("dlgSetupLogin_lng", "Msg_Error_AccountNotValidated"), Assert.Single(aMessages))
         Assert.Equal("clerk", Stored("Username"))
