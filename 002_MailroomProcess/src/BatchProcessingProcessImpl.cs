@@ -238,8 +238,10 @@ namespace MailroomProcess
                 }
                 catch (Exception ex)
                 {
+                    // No caller can catch on this thread: log, and let StopSTAThread's wait end.
                     m_Logger.LogMailroomProcess(LogLevel.Error, m_ProcessId, ex.Message);
-                    throw new FaultException(ex.Message);
+                    m_STAThreadTerminated.Set();
+                    return;
                 }
             }
             Console.WriteLine("KC Login finished.");
@@ -291,9 +293,13 @@ namespace MailroomProcess
                 {
                     Username = RK.GetValue("Username", "").ToString();
                     Password = RK.GetValue("PasswordAC", "").ToString();
-                    // The stored password is decrypted in place; a decrypt error goes into
-                    // strDecryptError, which is not checked.
+                    RK.Close();
+                    // The stored password is decrypted in place; a decrypt error is logged.
                     modEncryption.Decrypt(ref Password, SECKEY, ref strDecryptError);
+                    if (strDecryptError.Length > 0)
+                    {
+                        SchedulerLogger.GetInstance().LogMailroomProcess(LogLevel.Error, Process.GetCurrentProcess().Id, strDecryptError);
+                    }
                 }
             }
             catch(Exception ex)
