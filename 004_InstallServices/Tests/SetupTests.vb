@@ -57,13 +57,13 @@ Public Class SetupTests
         Return sText
     End Function
 
-    Private Shared Sub RunSetup(sArguments As String)
+    Private Shared Function RunSetup(sArguments As String) As Integer
         Dim oStart As New ProcessStartInfo("mono", """" & GetType(dlgSetupLogin).Assembly.Location & """ " & sArguments) With {.UseShellExecute = False}
         Using oProcess As Process = Process.Start(oStart)
             Assert.True(oProcess.WaitForExit(120000))
-            Assert.Equal(0, oProcess.ExitCode)
+            Return oProcess.ExitCode
         End Using
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Runs Main with this process's arguments, which name no mode: the setup dialog.
@@ -83,7 +83,8 @@ Public Class SetupTests
     Public Sub SilentInstallWritesTheServerSettings()
         Store("Username", "scan")
         Store("PasswordAC", Encrypted("pw"))
-        RunSetup("/Install /Silent")
+        ' The service registration itself fails here (no service manager), and says so.
+        Assert.Equal(1, RunSetup("/Install /Silent"))
         Assert.Equal("LocalSystemAdmin", Stored("ServicesLogonOption"))
         Assert.Equal(1, Stored("ServicesInteractionOption"))
         Assert.Equal("", Stored("Account"))
@@ -120,10 +121,13 @@ Public Class SetupTests
                 oDialog.txtConfirmPassword.Text = "svcpw"
                 oDialog.cboStartupTypeKBModule.SelectedIndex = 0
                 oDialog.btnInstall.PerformClick()
-            End Sub)
+            End Sub,
+            Sub(oForm) DirectCast(oForm, dlgSetupLogin).btnCancel.PerformClick())
         Assert.Equal(New Object() {"scan", "pw", True, "Manual", True, "*"c, "*"c, "*"c, "*"c}, aShown)
-        ' The account check needs the Windows logon API; No goes on with Local System.
-        Assert.EndsWith(Text("dlgSetupLogin_lng", "Msg_Error_AccountNotValidated"), Assert.Single(aMessages))
+        ' The account check needs the Windows logon API; No goes on with Local System, whose
+        ' install fails here too and is shown.
+        Assert.Equal(2, aMessages.Count)
+        Assert.EndsWith(Text("dlgSetupLogin_lng", "Msg_Error_AccountNotValidated"), aMessages(0))
         Assert.Equal("clerk", Stored("Username"))
         Assert.Equal("new", StoredPassword("PasswordAC"))
         Assert.Equal("OtherAccount", Stored("ServicesLogonOption"))
@@ -160,7 +164,7 @@ Public Class SetupTests
     Public Sub UninstallRemovesTheSevenSettingsValuesAndKeepsTheLogin()
         RunSetup("/Install /Silent")
         Store("Username", "scan")
-        RunSetup("/Uninstall")
+        Assert.Equal(0, RunSetup("/Uninstall"))
         For Each sName As String In {"AutoStartBatchProcessing", "BatchProcessingExePath", "ExtractionProcessPath", "MaxUsedCores", "LogfilePath", "MaxUsedMemory", "LogLevel"}
             Assert.Null(Stored(sName))
         Next
@@ -194,9 +198,13 @@ Public Class SetupTests
             oDialog.Show()
             oEdit(oDialog)
             GetType(dlgSetupLogin).GetMethod("CheckForChangesRequireringReinstalling", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oDialog, Nothing)
-            Dim oUtil As ServiceUtil = CType(GetType(dlgSetupLogin).GetField("_m_oServiceUtil", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oDialog), ServiceUtil)
-            Return {oUtil.bReinstallationSchedulerServerRequired, oUtil.bReinstallationKBServerRequired}
+            Return ReinstallFlagsOf(oDialog)
         End Using
+    End Function
+
+    Private Shared Function ReinstallFlagsOf(oDialog As dlgSetupLogin) As Boolean()
+        Dim oUtil As ServiceUtil = CType(GetType(dlgSetupLogin).GetField("_m_oServiceUtil", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oDialog), ServiceUtil)
+        Return {oUtil.bReinstallationSchedulerServerRequired, oUtil.bReinstallationKBServerRequired}
     End Function
 
     <Fact>
@@ -206,6 +214,33 @@ Public Class SetupTests
         Assert.Equal({True, True}, ReinstallFlags(Sub(d) d.txtAccount.Text = "other"))
         Assert.Equal({True, True}, ReinstallFlags(Sub(d) d.txtPassword.Text = "changed"))
         Assert.Equal({False, True}, ReinstallFlags(Sub(d) d.cboStartupTypeKBModule.SelectedIndex = 0))
+    End Sub
+
+    <Fact>
+    Public Sub AChangeSavedByARefusedClickStillReinstallsAndAFailedInstallKeepsTheDialog()
+        Store("ServicesLogonOption", "LocalSystemAdmin")
+        Store("ServicesInteractionOption", 0)
+        Dim aFlags() As Boolean = Nothing
+        Dim aMessages As List(Of String) = RunMain(DialogResult.OK,
+            Sub(oForm)
+                Dim oDialog As dlgSetupLogin = DirectCast(oForm, dlgSetupLogin)
+                oDialog.chkInteract.Checked = True
+                oDialog.txtConfirmPasswordAC.Text = "b"
+                oDialog.btnInstall.PerformClick()
+            End Sub,
+            Sub(oForm)
+                Dim oDialog As dlgSetupLogin = DirectCast(oForm, dlgSetupLogin)
+                oDialog.txtConfirmPasswordAC.Text = ""
+                oDialog.btnInstall.PerformClick()
+            End Sub,
+            Sub(oForm)
+                aFlags = ReinstallFlagsOf(DirectCast(oForm, dlgSetupLogin))
+                DirectCast(oForm, dlgSetupLogin).btnCancel.PerformClick()
+            End Sub)
+        ' The second message is the install's own error: no service manager here.
+        Assert.Equal(2, aMessages.Count)
+        Assert.Equal(String.Format(Text("dlgSetupLogin_lng", "Msg_PasswordsNotIdenticalAC"), "Galtarix Capture"), aMessages(0))
+        Assert.Equal({True, True}, aFlags)
     End Sub
 
 End Class

@@ -19,6 +19,7 @@ Public Class ServiceUtil
 
     'Win API
     Private Declare Sub GetSystemInfo Lib "kernel32" (ByRef lpSystemInfo As Systeminfo)
+    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Boolean
     Private Declare Auto Function LogonUser Lib "advapi32.dll" (ByVal lpszUsername As [String],
     ByVal lpszDomain As [String], ByVal lpszPassword As [String],
     ByVal dwLogonType As Integer, ByVal dwLogonProvider As Integer,
@@ -338,9 +339,11 @@ Public Class ServiceUtil
             oServiceController.ServiceName = ServiceName
             oServiceController.Refresh()
             If oServiceController.Status = ServiceControllerStatus.Stopped Then
+                oServiceController.Dispose()
                 Return True
             End If
         Catch ex As Exception
+            oServiceController.Dispose()
             Return True
         End Try
 
@@ -353,6 +356,7 @@ Public Class ServiceUtil
         Catch ex As Exception
             MessageBox.Show(System.String.Format(m_oResMgr.GetString("Error_ServiceCannotBeStopped"), DisplayName) _
                             & ", " & ex.Message)
+            oServiceController.Dispose()
             Return False
         End Try
 
@@ -373,6 +377,7 @@ Public Class ServiceUtil
         If oServiceController.Status = ServiceControllerStatus.Stopped Then
             RaiseEvent Info(System.String.Format(oServiceController.ServiceName & " is stopped"))
         End If
+        oServiceController.Dispose()
 
         Return True
 
@@ -707,6 +712,7 @@ Public Class ServiceUtil
             sError = sError & ControlChars.NewLine & GetErrorMessage(iErrorCode)
             Throw New Exception(sError)
         End If
+        CloseHandle(tokenHandle)
 
     End Sub
 #End Region

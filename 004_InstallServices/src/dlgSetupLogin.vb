@@ -139,7 +139,7 @@ Public Class dlgSetupLogin
 
         ' This flag only decides whether btnInstall_Click validates the account before installing.
         If System.Environment.OSVersion.Version.Major >= 5 Then
-            If System.Environment.OSVersion.Version.Minor >= 1 Then
+            If System.Environment.OSVersion.Version.Minor >= 1 Or System.Environment.OSVersion.Version.Major > 5 Then
                 m_bPlatFormIsXP = True
             Else
                 m_bPlatFormIsXP = False
@@ -1132,6 +1132,17 @@ End Try
             End While
 
         Catch oEx As Exception
+            ' The dialog stays open for another try; a silent install shows no message and ends
+            ' with exit code 1.
+            If SilentMode = False Then
+                MessageBox.Show(oEx.Message, OEM, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                Environment.ExitCode = 1
+            End If
+            btnInstall.Enabled = True
+            pgbService.Visible = False
+            lblAction.Text = ""
+            Exit Sub
         End Try
 
 
@@ -1314,8 +1325,10 @@ End Try
             REM in case InitStateKBModule in register is empty service has to be installed anyway
             bReinstallationKBServerRequired = True
         End If
-        m_oServiceUtil.bReinstallationKBServerRequired = bReinstallationKBServerRequired
-        m_oServiceUtil.bReinstallationSchedulerServerRequired = bReinstallationSchedulerServerRequired
+        ' A click that stopped before installing has already saved its settings, so a reinstall
+        ' that it found is kept for the next click.
+        m_oServiceUtil.bReinstallationKBServerRequired = m_oServiceUtil.bReinstallationKBServerRequired Or bReinstallationKBServerRequired
+        m_oServiceUtil.bReinstallationSchedulerServerRequired = m_oServiceUtil.bReinstallationSchedulerServerRequired Or bReinstallationSchedulerServerRequired
 
     End Sub
 #End Region
@@ -1336,6 +1349,7 @@ End Try
             If Not ServerReg.GetValue(Registy) Is Nothing And CStr(ServerReg.GetValue(Registy)) <> "" Then
                 sRegisterEntry = ServerReg.GetValue(Registy)
             End If
+            ServerReg.Close()
 
         Catch ex As Exception
 

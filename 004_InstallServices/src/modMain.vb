@@ -149,6 +149,7 @@ Module modMain
             ' into an empty product name, which then stops the program.
             reg = Registry.LocalMachine.OpenSubKey("SOFTWARE\Galtarix\Transformation")
             m_sOEM = CStr(reg.GetValue(REG_OEM))
+            reg.Close()
         Catch ex As Exception
             m_sOEM = ""
         End Try
@@ -181,6 +182,7 @@ Module modMain
             ' A missing value yields the empty default, which is treated like a read error
             ' below.
             m_sServerPath = CStr(regServer.GetValue(REG_ServerPath, ""))
+            regServer.Close()
         Catch ex As Exception
             m_sServerPath = ""
         End Try
@@ -198,7 +200,7 @@ Module modMain
         End Try
         'show error and exit if no Ascent Server Path exists
         If Len(m_sAscentExePath) = 0 Then
-            MsgBox(String.Format(m_oResMgr.GetString("AscentServerPathNotFound"), m_sCaptureAppTitle), MsgBoxStyle.Exclamation)
+            MsgBox(String.Format(m_oResMgr.GetString("AscentServerPathNotFound"), AscentInfo.AppTitleWithoutVersion), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
         Try
@@ -245,6 +247,8 @@ Module modMain
             m_oServiceUtil.UninstallServices()
             olgServices.RemovePerformanceCounter()
             RemoveRegistryKeys()
+            olgServices.Dispose()
+            olgServices = Nothing
         Else
             ' With neither Install nor Uninstall given, the full dialog is shown with its
             ' cancel button. Silent alone has no effect.
