@@ -9,9 +9,9 @@ namespace Galtarix.Cascade.Forms
 	/// and member order must stay as the type library defines them or late-bound calls reach the
 	/// wrong method.
 	/// </summary>
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[Guid("DB9EE877-3060-4C8F-9A8C-2F794BBF1867")]
-	[ClassInterface((short) 0)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport]
 	public class CscDebugInfoClass : ICscDebugInfo, CscDebugInfo
 	{

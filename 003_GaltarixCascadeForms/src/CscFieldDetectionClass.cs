@@ -8,10 +8,10 @@ namespace Galtarix.Cascade.Forms
 	/// The event source string lists interface names separated by null characters and ends with a
 	/// double null; editing it without keeping that shape breaks event hookup.
 	/// </summary>
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[Guid("9244F7E5-F995-4EFE-B5A3-84403D42F0FF")]
 	[ComSourceInterfaces("Galtarix.Cascade.Forms._ICscFieldDetectionEvents\0\0")]
-	[ClassInterface((short) 0)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport]
 	public class CscFieldDetectionClass : ICscFieldDetection, CscFieldDetection, _ICscFieldDetectionEvents_Event
 	{

@@ -9,8 +9,8 @@ namespace Galtarix.Cascade.Forms
 	/// COM class wrapper; member DispIds must match the native type library.
 	/// </summary>
 	[Guid("C4D42B6B-41F8-4134-939D-B6F142FCAF13")]
-	[ClassInterface((short) 0)]
-	[TypeLibType(2)]
+	[ClassInterface(ClassInterfaceType.None)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[ComImport]
 	public class CscLinePatternFinderClass : ICscLinePatternFinder, CscLinePatternFinder
 	{

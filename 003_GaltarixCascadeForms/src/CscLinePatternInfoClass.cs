@@ -8,9 +8,9 @@ namespace Galtarix.Cascade.Forms
 	/// <summary>
 	/// COM class wrapper; a line pattern holds an indexed list of lines added through AddLine.
 	/// </summary>
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[Guid("5ED7881E-7BE5-499D-9288-D2877D4B185C")]
-	[ClassInterface((short) 0)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport]
 	public class CscLinePatternInfoClass : ICscLinePatternInfo, CscLinePatternInfo
 	{

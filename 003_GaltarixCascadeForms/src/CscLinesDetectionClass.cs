@@ -8,8 +8,8 @@ namespace Galtarix.Cascade.Forms
 	/// COM class wrapper for line detection; DispIds must match the native type library.
 	/// </summary>
 	[Guid("D5E80259-7875-4668-BFF3-9FF0D06EC270")]
-	[TypeLibType(2)]
-	[ClassInterface((short) 0)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport]
 	public class CscLinesDetectionClass : ICscLinesDetection, CscLinesDetection
 	{

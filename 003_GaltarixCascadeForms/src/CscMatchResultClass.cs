@@ -9,9 +9,9 @@ namespace Galtarix.Cascade.Forms
 	/// COM class wrapper for the result of matching an image against a reference.
 	/// </summary>
 	[ComImport]
-	[ClassInterface((short) 0)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[Guid("03A66FE8-50E4-42F2-841A-FFAD8305900B")]
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	public class CscMatchResultClass : ICscMatchResult, CscMatchResult
 	{
 		/// <summary>

@@ -8,8 +8,8 @@ namespace Galtarix.Cascade.Forms
 	/// <summary>
 	/// COM class wrapper for a single OMR field.
 	/// </summary>
-	[TypeLibType(2)]
-	[ClassInterface((short) 0)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[Guid("FDB86C1A-6011-4C74-83E3-0856A13B6E1E")]
 	[ComImport]
 	public class CscOMRFieldClass : ICscOMRField, CscOMRField

@@ -8,9 +8,9 @@ namespace Galtarix.Cascade.Forms
 	/// <summary>
 	/// Collection of OMR fields passed to GetOMRResults.
 	/// </summary>
-	[ClassInterface((short) 0)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[Guid("4ABDA1FA-F2A1-4278-A34E-89CE81E637C6")]
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[ComImport]
 	public class CscOMRFieldsClass : ICscOMRFields, CscOMRFields
 	{

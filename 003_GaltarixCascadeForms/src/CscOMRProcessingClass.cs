@@ -9,8 +9,8 @@ namespace Galtarix.Cascade.Forms
 	/// COM class wrapper for OMR processing; the rectangle parameters are read on entry and
 	/// overwritten with the result.
 	/// </summary>
-	[TypeLibType(2)]
-	[ClassInterface((short) 0)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
+	[ClassInterface(ClassInterfaceType.None)]
 	[Guid("0F7F8142-8388-439B-BCBB-C81EDC3D39FA")]
 	[ComImport]
 	public class CscOMRProcessingClass : ICscOMRProcessing, CscOMRProcessing

@@ -6,7 +6,7 @@ namespace Galtarix.Cascade.Forms
 	/// Source (dispatch) interface of the field detector's events.
 	/// </summary>
 	[ComImport]
-	[TypeLibType(4096)]
+	[TypeLibType(TypeLibTypeFlags.FDispatchable)]
 	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 	[Guid("B37E77E4-B6FE-42DE-81AA-514C72853F95")]
 	public interface _ICscFieldDetectionEvents
@@ -17,7 +17,7 @@ namespace Galtarix.Cascade.Forms
 	/// The .NET event view of _ICscFieldDetectionEvents.
 	/// </summary>
 	[ComVisible(false)]
-	[TypeLibType(16)]
+	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	public interface _ICscFieldDetectionEvents_Event
 	{
 	}

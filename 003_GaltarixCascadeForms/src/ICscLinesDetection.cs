@@ -4,7 +4,7 @@ namespace Galtarix.Cascade.Forms {
     /// stay unchanged, and every call goes through the vtable in the order the methods are
     /// declared.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType((short)4160), System.Runtime.InteropServices.Guid("18101C59-E16E-4D32-8F52-C38075F0F906")]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType(4160), System.Runtime.InteropServices.Guid("18101C59-E16E-4D32-8F52-C38075F0F906")]
     public interface ICscLinesDetection {
         /// <summary>
         /// Methods are bound by vtable slot, so reordering, inserting or removing members here

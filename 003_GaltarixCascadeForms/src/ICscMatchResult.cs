@@ -3,7 +3,7 @@ namespace Galtarix.Cascade.Forms {
     /// Holds the outcome of matching a document against a reference page: local match regions plus
     /// an optional global correction.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType((short)4160), System.Runtime.InteropServices.Guid("C75535FE-1030-4127-A6B1-D9D7B3B72224")]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType(4160), System.Runtime.InteropServices.Guid("C75535FE-1030-4127-A6B1-D9D7B3B72224")]
     public interface ICscMatchResult {
         /// <summary>
         /// Both coordinates are in/out, so the caller's x and y are overwritten in place with the

@@ -3,7 +3,7 @@ namespace Galtarix.Cascade.Forms {
     /// TypeLibType 4288 differs from the 4160 used on some other interfaces here; keep the flags as
     /// declared, because they describe how the type library exposes the interface.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("F1BDAB5C-A9CD-42AC-80E7-FDDD30338733"), System.Runtime.InteropServices.TypeLibType((short)4288)]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("F1BDAB5C-A9CD-42AC-80E7-FDDD30338733"), System.Runtime.InteropServices.TypeLibType(4288)]
     public interface ICscOMRField {
         /// <summary>
         /// Out parameters: the caller's values are not read, only written.

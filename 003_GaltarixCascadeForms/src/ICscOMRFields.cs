@@ -1,5 +1,5 @@
 namespace Galtarix.Cascade.Forms {
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("E53170F0-D63A-4FF1-ACB7-66966A0EEE16"), System.Runtime.InteropServices.TypeLibType((short)4288)]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("E53170F0-D63A-4FF1-ACB7-66966A0EEE16"), System.Runtime.InteropServices.TypeLibType(4288)]
     public interface ICscOMRFields {
         /// <summary>
         /// Takes the class type CscOMRField, not the ICscOMRField interface.

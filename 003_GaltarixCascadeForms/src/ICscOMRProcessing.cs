@@ -1,5 +1,5 @@
 namespace Galtarix.Cascade.Forms {
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("ED307C6C-D88F-44FD-AA71-9F23EC8C1CF3"), System.Runtime.InteropServices.TypeLibType((short)4288)]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("ED307C6C-D88F-44FD-AA71-9F23EC8C1CF3"), System.Runtime.InteropServices.TypeLibType(4288)]
     public interface ICscOMRProcessing {
         /// <summary>
         /// Unlike OMR fields, rectangles here are Left, Top, Width and Height, passed in and

@@ -2,7 +2,7 @@ namespace Galtarix.Cascade.Forms {
     /// <summary>
     /// A result is itself a representation; both declare DispId 1 for RepType.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType((short)4160), System.Runtime.InteropServices.Guid("1287E1C9-FDB6-4A2D-AE63-050811D7D6F3")]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType(4160), System.Runtime.InteropServices.Guid("1287E1C9-FDB6-4A2D-AE63-050811D7D6F3")]
     public interface ICscResult : ICscRepresentation {
         /// <summary>
         /// Redeclared with new so this interface's vtable carries the inherited slot in order;

@@ -1,5 +1,5 @@
 namespace Galtarix.Cascade.Forms {
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType((short)4288), System.Runtime.InteropServices.Guid("F57F89F6-3DEC-4D15-A62A-F5398C60F10C")]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType(4288), System.Runtime.InteropServices.Guid("F57F89F6-3DEC-4D15-A62A-F5398C60F10C")]
     public interface ICscSolidBlackBoxFinder {
         /// <summary>
         /// Drops boxes from a previous Find; GetBox reads only what the latest search stored.

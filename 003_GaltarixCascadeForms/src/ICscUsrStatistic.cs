@@ -2,7 +2,7 @@ namespace Galtarix.Cascade.Forms {
     /// <summary>
     /// One statistics record: a user, a time, a duration, a keystroke count and a module.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("AC1AC3A1-65A9-5100-93A3-B488B12E3881"), System.Runtime.InteropServices.TypeLibType((short)4288)]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("AC1AC3A1-65A9-5100-93A3-B488B12E3881"), System.Runtime.InteropServices.TypeLibType(4288)]
     public interface ICscUsrStatistic {
         [System.Runtime.InteropServices.DispId(1)]
         string UserName {
@@ -43,7 +43,7 @@ namespace Galtarix.Cascade.Forms {
     /// <summary>
     /// Collection of user statistics records, read by position.
     /// </summary>
-    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("52F513E7-2766-4CCF-A79E-C85BCBC98A84"), System.Runtime.InteropServices.TypeLibType((short)4288)]
+    [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.Guid("52F513E7-2766-4CCF-A79E-C85BCBC98A84"), System.Runtime.InteropServices.TypeLibType(4288)]
     public interface ICscUsrStatistics {
         [System.Runtime.InteropServices.DispId(1)]
         int Count { [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall), System.Runtime.InteropServices.DispId(1)]

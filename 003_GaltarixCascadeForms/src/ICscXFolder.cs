@@ -374,12 +374,12 @@ public interface ICscXFolder
 	}
 
 	/// <summary>
-	/// TypeLibFunc(64) is the hidden flag, so this method is not listed in browsers or IntelliSense
-	/// of the type library but can still be called.
+	/// Hidden, so this method is not listed in browsers or IntelliSense of the type library but can
+	/// still be called.
 	/// </summary>
 	[MethodImpl(MethodImplOptions.InternalCall)]
 	[DispId(42)]
-	[TypeLibFunc(64)]
+	[TypeLibFunc(TypeLibFuncFlags.FHidden)]
 	void SetDocumentReviewForceValid([In] bool newVal);
 
 	[DispId(43)]
@@ -408,12 +408,12 @@ public interface ICscXFolder
 	/// </summary>
 	[MethodImpl(MethodImplOptions.InternalCall)]
 	[DispId(45)]
-	[TypeLibFunc(64)]
+	[TypeLibFunc(TypeLibFuncFlags.FHidden)]
 	void SetFolderAccessPermissions([In] uint nNewVal);
 
 	[MethodImpl(MethodImplOptions.InternalCall)]
 	[DispId(46)]
-	[TypeLibFunc(64)]
+	[TypeLibFunc(TypeLibFuncFlags.FHidden)]
 	void SetFolderAccessPermission([In] CscXFolderAccessPermissions eNewVal);
 
 	/// <summary>
@@ -422,7 +422,7 @@ public interface ICscXFolder
 	/// </summary>
 	[MethodImpl(MethodImplOptions.InternalCall)]
 	[DispId(47)]
-	[TypeLibFunc(64)]
+	[TypeLibFunc(TypeLibFuncFlags.FHidden)]
 	uint GetFolderAccessPermissions();
 
 	/// <summary>
@@ -430,6 +430,6 @@ public interface ICscXFolder
 	/// </summary>
 	[MethodImpl(MethodImplOptions.InternalCall)]
 	[DispId(48)]
-	[TypeLibFunc(64)]
+	[TypeLibFunc(TypeLibFuncFlags.FHidden)]
 	bool GetFolderAccessPermission([In] CscXFolderAccessPermissions eValToCheck);
 }
