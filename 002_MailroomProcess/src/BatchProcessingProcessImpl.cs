@@ -304,9 +304,9 @@ namespace MailroomProcess
             }
             catch(Exception ex)
             {
-                SchedulerLogger m_Logger = SchedulerLogger.GetInstance();
+                SchedulerLogger Logger = SchedulerLogger.GetInstance();
                 int ProcessId = Process.GetCurrentProcess().Id;
-                m_Logger.LogMailroomProcess(LogLevel.Error, ProcessId, ex.Message);
+                Logger.LogMailroomProcess(LogLevel.Error, ProcessId, ex.Message);
             }
         }
 
